@@ -1,4 +1,4 @@
-Partial Class ClientCompanyview
+Partial Public Class ClientCompanyview
     Inherits AspNetMaker9_Travel_System_Centralized
     Public ClientCompany_view As cClientCompany_view
 
