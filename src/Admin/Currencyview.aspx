@@ -1,5 +1,5 @@
-<%@ Page Language="vb" AutoEventWireup="false" CodeFile="Currencyview.aspx.vb" Inherits="Currencyview" ClassName="Currencyview" ResponseEncoding="utf-8" ValidateRequest="true" MasterPageFile="masterpage.master"%>
-<asp:Content ID="Content" ContentPlaceHolderID="MainContent" Runat="Server">
+<%@ Page Language="vb" AutoEventWireup="true" Inherits="Currencyview" ClassName="Currencyview" ResponseEncoding="utf-8" ValidateRequest="true" MasterPageFile="masterpage.master"%>
+<asp:Content ID="Content" ContentPlaceHolderID="Content" Runat="Server">
 <% If ew_Empty(Currency.Export) Then %>
 <script type="text/javascript">
 <!--

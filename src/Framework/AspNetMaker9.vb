@@ -24,6 +24,12 @@ Partial Public Class AspNetMaker9_Travel_System_Centralized
     Public ClientCompany As cClientCompany
     Public CityDictionary As cCityDictionary
     Public SocialNetwork As cSocialNetwork
+    Public WebsiteInfoSocialNetwork As cWebsiteInfoSocialNetwork
+    Public CompanyFAQ As cCompanyFAQ
+    Public CompanyFAQDictionary As cCompanyFAQDictionary
+    Public CompanyVideosType As cCompanyVideosType
+    Public FlightCompany As cFlightCompany
+    Public FlightCompanyDictionary As cFlightCompanyDictionary
 
     ' Work variables of the compiled pages' markup
     Public selwrk As String

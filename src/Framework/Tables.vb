@@ -86,4 +86,96 @@ Partial Public Class AspNetMaker9_Travel_System_Centralized
             Date_Edit = AddField("Date_Edit", EW_DATATYPE_DATE)
         End Sub
     End Class
+
+    Public Class cWebsiteInfoSocialNetwork
+        Inherits cTable
+        Public WebsiteInfoSocialNetworkID, SocialNetworkID, Link, Sort, Show As cField
+
+        Public Sub New(ByVal page As AspNetMakerPage)
+            MyBase.New("WebsiteInfoSocialNetwork", "WebsiteInfoSocialNetworkID")
+            WebsiteInfoSocialNetworkID = AddField("WebsiteInfoSocialNetworkID", EW_DATATYPE_NUMBER)
+            SocialNetworkID = AddField("SocialNetworkID", EW_DATATYPE_NUMBER)
+            Link = AddField("Link", EW_DATATYPE_STRING)
+            Sort = AddField("Sort", EW_DATATYPE_NUMBER)
+            Show = AddField("Show", EW_DATATYPE_BOOLEAN)
+        End Sub
+    End Class
+
+    Public Class cCompanyFAQ
+        Inherits cTable
+        Public CompanyFAQID, FAQName_Unused, Sort, Show, UserID_Add, Date_Add, UserID_Edit, Date_Edit As cField
+
+        Public Sub New(ByVal page As AspNetMakerPage)
+            MyBase.New("CompanyFAQ", "CompanyFAQID")
+            CompanyFAQID = AddField("CompanyFAQID", EW_DATATYPE_NUMBER)
+            FAQName_Unused = AddField("FAQName_Unused", EW_DATATYPE_STRING)
+            Sort = AddField("Sort", EW_DATATYPE_NUMBER)
+            Show = AddField("Show", EW_DATATYPE_BOOLEAN)
+            UserID_Add = AddField("UserID_Add", EW_DATATYPE_NUMBER)
+            Date_Add = AddField("Date_Add", EW_DATATYPE_DATE)
+            UserID_Edit = AddField("UserID_Edit", EW_DATATYPE_NUMBER)
+            Date_Edit = AddField("Date_Edit", EW_DATATYPE_DATE)
+        End Sub
+    End Class
+
+    Public Class cCompanyFAQDictionary
+        Inherits cTable
+        Public DictionaryID, CompanyFAQID, LanguageID, Question, Answer As cField
+
+        Public Sub New(ByVal page As AspNetMakerPage)
+            MyBase.New("CompanyFAQDictionary", "DictionaryID")
+            DictionaryID = AddField("DictionaryID", EW_DATATYPE_NUMBER)
+            CompanyFAQID = AddField("CompanyFAQID", EW_DATATYPE_NUMBER)
+            LanguageID = AddField("LanguageID", EW_DATATYPE_NUMBER)
+            Question = AddField("Question", EW_DATATYPE_MEMO)
+            Answer = AddField("Answer", EW_DATATYPE_MEMO)
+        End Sub
+    End Class
+
+    Public Class cCompanyVideosType
+        Inherits cTable
+        Public CompanyVideosTypeID, TypeName, Sort, Show, UserID_Add, Date_Add, UserID_Edit, Date_Edit As cField
+
+        Public Sub New(ByVal page As AspNetMakerPage)
+            MyBase.New("CompanyVideosType", "CompanyVideosTypeID")
+            CompanyVideosTypeID = AddField("CompanyVideosTypeID", EW_DATATYPE_NUMBER)
+            TypeName = AddField("TypeName", EW_DATATYPE_STRING)
+            Sort = AddField("Sort", EW_DATATYPE_NUMBER)
+            Show = AddField("Show", EW_DATATYPE_BOOLEAN)
+            UserID_Add = AddField("UserID_Add", EW_DATATYPE_NUMBER)
+            Date_Add = AddField("Date_Add", EW_DATATYPE_DATE)
+            UserID_Edit = AddField("UserID_Edit", EW_DATATYPE_NUMBER)
+            Date_Edit = AddField("Date_Edit", EW_DATATYPE_DATE)
+        End Sub
+    End Class
+
+    Public Class cFlightCompany
+        Inherits cTable
+        Public FlightCompanyID, Name_Unsed, Show, Sort, UserID_Add, Date_Add, UserID_Edit, Date_Edit As cField
+
+        Public Sub New(ByVal page As AspNetMakerPage)
+            MyBase.New("FlightCompany", "FlightCompanyID")
+            FlightCompanyID = AddField("FlightCompanyID", EW_DATATYPE_NUMBER)
+            Name_Unsed = AddField("Name_Unsed", EW_DATATYPE_STRING)
+            Show = AddField("Show", EW_DATATYPE_BOOLEAN)
+            Sort = AddField("Sort", EW_DATATYPE_NUMBER)
+            UserID_Add = AddField("UserID_Add", EW_DATATYPE_NUMBER)
+            Date_Add = AddField("Date_Add", EW_DATATYPE_DATE)
+            UserID_Edit = AddField("UserID_Edit", EW_DATATYPE_NUMBER)
+            Date_Edit = AddField("Date_Edit", EW_DATATYPE_DATE)
+        End Sub
+    End Class
+
+    ' Only what the FlightCompany add page reads: its detail grid is not part of the sources
+    Public Class cFlightCompanyDictionary
+        Inherits cTable
+        Public FlightCompanyID As cField
+        Public DetailAdd As Boolean
+        Public DetailParms As String = ""
+
+        Public Sub New(ByVal page As AspNetMakerPage)
+            MyBase.New("FlightCompanyDictionary")
+            FlightCompanyID = AddField("FlightCompanyID", EW_DATATYPE_NUMBER)
+        End Sub
+    End Class
 End Class

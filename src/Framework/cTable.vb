@@ -41,8 +41,6 @@ Partial Public Class AspNetMaker9_Travel_System_Centralized
         Public GridAddRowCount As Integer = 5
         Public TableCustomInnerHtml As String = ""
         Public SqlOrderBy As String = ""
-        Public CurrentMasterTable As String = ""
-        Public DetailAdd As Boolean
 
         Public Sub New(ByVal name As String, ByVal ParamArray keys As String())
             TableVar = name
@@ -125,6 +123,15 @@ Partial Public Class AspNetMaker9_Travel_System_Centralized
             End Get
             Set(ByVal v As String)
                 SessionValue("ReturnUrl") = v
+            End Set
+        End Property
+
+        Public Property CurrentMasterTable() As String
+            Get
+                Return Convert.ToString(SessionValue("MasterTable"))
+            End Get
+            Set(ByVal v As String)
+                SessionValue("MasterTable") = v
             End Set
         End Property
 
