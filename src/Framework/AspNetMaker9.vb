@@ -2,6 +2,7 @@
 ' and the objects of the request being served.
 Partial Public Class AspNetMaker9_Travel_System_Centralized
     Inherits System.Web.UI.Page
+    Implements System.Web.SessionState.IRequiresSessionState
 
     Public Const EW_ROWTYPE_VIEW As Integer = 1
     Public Const EW_ROWTYPE_ADD As Integer = 2
