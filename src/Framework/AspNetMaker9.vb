@@ -353,6 +353,11 @@ Partial Public Class AspNetMaker9_Travel_System_Centralized
         Return Regex.IsMatch(value.Trim(), "^[\w.%+-]+@[\w.-]+\.[A-Za-z]{2,}$")
     End Function
 
+    Public Shared Function ew_CheckInteger(ByVal value As String) As Boolean
+        If ew_Empty(value) Then Return True
+        Return Regex.IsMatch(value.Trim(), "^[+-]?\d+$")
+    End Function
+
     ' Date formats: 5 yyyy/MM/dd, 6 MM/dd/yyyy, 7 dd/MM/yyyy, 9-11 the same with the time
     Private Shared Function ew_DateFormat(ByVal namedformat As Integer) As String
         Select Case namedformat
