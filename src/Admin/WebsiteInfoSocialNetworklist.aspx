@@ -1,4 +1,4 @@
-<%@ Page ClassName="WebsiteInfoSocialNetworklist" Language="VB" MasterPageFile="masterpage.master" CodeFile="WebsiteInfoSocialNetworklist.aspx.vb" Inherits="WebsiteInfoSocialNetworklist" CodePage="65001" %>
+<%@ Page ClassName="WebsiteInfoSocialNetworklist" Language="VB" MasterPageFile="masterpage.master" Inherits="WebsiteInfoSocialNetworklist" CodePage="65001" %>
 <asp:Content ID="cntPageContent" ContentPlaceHolderID="Content" Runat="Server">
 <%
 If ew_Empty(WebsiteInfoSocialNetwork.Export) Then%>
@@ -24,6 +24,7 @@ WebsiteInfoSocialNetwork_list.Page_Connect = function() {
 WebsiteInfoSocialNetwork_list.Page_Ready = function() {
 }
 
+//-->
 </script>
 <script type="text/javascript">
 <!--
