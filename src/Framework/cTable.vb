@@ -314,7 +314,7 @@ Partial Public Class AspNetMaker9_Travel_System_Centralized
 
         ' Sorting: a header link asks for the other order than the one in use
         Public Function SortUrl(ByVal fld As cField) As String
-            If ew_NotEmpty(CurrentAction) OrElse ew_NotEmpty(Export) OrElse fld.FldDataType = EW_DATATYPE_MEMO Then Return ""
+            If ew_NotEmpty(CurrentAction) OrElse ew_NotEmpty(Export) Then Return ""
             Return ew_CurrentPage() & "?order=" & ew_UrlEncode(fld.FldName) & "&ordertype=" & IIf(fld.Sort = "ASC", "DESC", "ASC")
         End Function
 
