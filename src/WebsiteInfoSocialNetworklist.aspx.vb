@@ -216,9 +216,9 @@ Partial Public Class WebsiteInfoSocialNetworklist
             If StartRec <= 0 Then
                 StartRec = 1
             ElseIf StartRec > TotalRecs Then
-                StartRec = (TotalRecs - 1) \ DisplayRecs * DisplayRecs + 1 ' Last page
+                StartRec = ((TotalRecs - 1) \ DisplayRecs) * DisplayRecs + 1 ' Last page
             ElseIf (StartRec - 1) Mod DisplayRecs <> 0 Then
-                StartRec = (StartRec - 1) \ DisplayRecs * DisplayRecs + 1 ' Page boundary
+                StartRec = ((StartRec - 1) \ DisplayRecs) * DisplayRecs + 1 ' Page boundary
             End If
             WebsiteInfoSocialNetwork.StartRecordNumber = StartRec
         End Sub
