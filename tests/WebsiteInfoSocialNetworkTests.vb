@@ -18,7 +18,7 @@ Public Class WebsiteInfoSocialNetworkTests
         body = admin.Get(Page & "?RecPerPage=2").Body
         Assert.Contains("Records&nbsp;1&nbsp;to&nbsp;2&nbsp;of&nbsp;3", body)
         Assert.DoesNotContain("I9 Alpha", body)
-        body = admin.Get(Page & "?start=3").Body
+        body = admin.Get(Page & "?start=9").Body ' past the end: back to the last page
         Assert.Contains("I9 Alpha", body)
         Assert.DoesNotContain("I9 Beta", body)
 
