@@ -662,8 +662,8 @@ Partial Public Class SocialNetworklist
                     StartRec = (nPageNo - 1) * DisplayRecs + 1
                     If StartRec <= 0 Then
                         StartRec = 1
-                    ElseIf StartRec >= (TotalRecs - 1) \ DisplayRecs * DisplayRecs + 1 Then
-                        StartRec = (TotalRecs - 1) \ DisplayRecs * DisplayRecs + 1
+                    ElseIf StartRec >= ((TotalRecs - 1) \ DisplayRecs) * DisplayRecs + 1 Then
+                        StartRec = ((TotalRecs - 1) \ DisplayRecs) * DisplayRecs + 1
                     End If
                     SocialNetwork.StartRecordNumber = StartRec
                 End If
@@ -677,10 +677,10 @@ Partial Public Class SocialNetworklist
                 StartRec = 1 ' Reset start record counter
                 SocialNetwork.StartRecordNumber = StartRec
             ElseIf StartRec > TotalRecs Then ' Avoid starting record > total records
-                StartRec = (TotalRecs - 1) \ DisplayRecs * DisplayRecs + 1 ' Point to last page first record
+                StartRec = ((TotalRecs - 1) \ DisplayRecs) * DisplayRecs + 1 ' Point to last page first record
                 SocialNetwork.StartRecordNumber = StartRec
             ElseIf (StartRec - 1) Mod DisplayRecs <> 0 Then
-                StartRec = (StartRec - 1) \ DisplayRecs * DisplayRecs + 1 ' Point to page boundary
+                StartRec = ((StartRec - 1) \ DisplayRecs) * DisplayRecs + 1 ' Point to page boundary
                 SocialNetwork.StartRecordNumber = StartRec
             End If
         End Sub

@@ -950,7 +950,7 @@ Partial Public Class Usersedit
             If ew_Empty(Users.Password.FormValue) Then
                 ew_AddMessage(gsFormError, Language.Phrase("EnterRequiredField") & " - " & Users.Password.FldCaption)
             End If
-            If ew_Empty(Users.UserLevel.FormValue) Then
+            If Security.CanAdmin AndAlso ew_Empty(Users.UserLevel.FormValue) Then
                 ew_AddMessage(gsFormError, Language.Phrase("EnterRequiredField") & " - " & Users.UserLevel.FldCaption)
             End If
             If ew_Empty(Users.AgentID.FormValue) Then
