@@ -26,6 +26,8 @@ Partial Public Class AspNetMaker9_Travel_System_Centralized
         Public UseTokenInUrl As Boolean = False
         Public Export As String = ""
         Public ExportAll As Boolean = True
+        Public ExportReturnUrl As String = ""
+        Public CurrentDetailTable As String = ""
         Public CurrentAction As String = ""
         Public CurrentFilter As String = ""
         Public CurrentOrder As String = ""
@@ -106,24 +108,11 @@ Partial Public Class AspNetMaker9_Travel_System_Centralized
             End Set
         End Property
 
-        Public Property ExportReturnUrl() As String
+        ' Where an add, edit or delete page goes when done
+        Public ReadOnly Property ReturnUrl() As String
             Get
-                Return IIf(ew_NotEmpty(SessionValue("ExportReturnUrl")), SessionValue("ExportReturnUrl"), ListUrl)
-            End Get
-            Set(ByVal v As String)
-                SessionValue("ExportReturnUrl") = v
-            End Set
-        End Property
-
-        Public Property ReturnUrl() As String
-            Get
-                If ew_NotEmpty(ew_Get("return")) Then Return ew_Get("return")
-                If ew_NotEmpty(SessionValue("ReturnUrl")) Then Return SessionValue("ReturnUrl")
                 Return ListUrl
             End Get
-            Set(ByVal v As String)
-                SessionValue("ReturnUrl") = v
-            End Set
         End Property
 
         Public Property CurrentMasterTable() As String
@@ -132,15 +121,6 @@ Partial Public Class AspNetMaker9_Travel_System_Centralized
             End Get
             Set(ByVal v As String)
                 SessionValue("MasterTable") = v
-            End Set
-        End Property
-
-        Public Property CurrentDetailTable() As String
-            Get
-                Return Convert.ToString(SessionValue("DetailTable"))
-            End Get
-            Set(ByVal v As String)
-                SessionValue("DetailTable") = v
             End Set
         End Property
 
