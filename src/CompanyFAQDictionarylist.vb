@@ -217,6 +217,14 @@ Partial Public Class CompanyFAQDictionarylist
             Dim oListOpt As cListOption = ExportOptions.Add("print")
             oListOpt.Body = "<a href=""" & PageUrl & "export=print"">" & Language.Phrase("PrinterFriendly") & "</a>"
             oListOpt.Visible = ew_Empty(CompanyFAQDictionary.Export) AndAlso ew_Empty(CompanyFAQDictionary.CurrentAction)
+
+            ' Row links, each with the user's right, hidden as the printer friendly link is
+            For Each name As String In New String() {"view", "edit", "delete"}
+                ListOptions.Add(name).CssStyle = "white-space: nowrap;"
+            Next
+            ListOptions.GetItem("view").Visible = oListOpt.Visible AndAlso Security.CanView
+            ListOptions.GetItem("edit").Visible = oListOpt.Visible AndAlso Security.CanEdit
+            ListOptions.GetItem("delete").Visible = oListOpt.Visible AndAlso Security.CanDelete
         End Sub
 
         Private Function SortFields() As cField()
@@ -327,8 +335,12 @@ Partial Public Class CompanyFAQDictionarylist
             Next
         End Sub
 
-        ' No row links on this page
+        ' The row's links to its key
         Public Sub RenderListOptions()
+            ListOptions.LoadDefault()
+            ListOptions.GetItem("view").Body = "<a class=""ewRowLink"" href=""" & CompanyFAQDictionary.ViewUrl & """>" & Language.Phrase("ViewLink") & "</a>"
+            ListOptions.GetItem("edit").Body = "<a class=""ewRowLink"" href=""" & CompanyFAQDictionary.EditUrl & """>" & Language.Phrase("EditLink") & "</a>"
+            ListOptions.GetItem("delete").Body = "<a class=""ewRowLink"" href=""" & CompanyFAQDictionary.DeleteUrl & """>" & Language.Phrase("DeleteLink") & "</a>"
         End Sub
 
         '

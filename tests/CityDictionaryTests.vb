@@ -22,12 +22,25 @@ Public Class CityDictionaryTests
     End Sub
 
     <Fact>
-    Public Sub CopyOfAnUnknownRowGoesBackToTheList()
+    Public Sub HtmlInTheRichTextFieldIsInsertedAsPosted()
+        Dim s = Site.SignedIn()
+        Dim added = s.Post("CityDictionaryadd.aspx", "a_add", "A", "x_CityID", "9", "x_LanguageID", "1", "x_zName", "Aswan i13", "x_Details", "<b>Columns</b>")
+        Assert.Equal(302, added.Status)
+        Dim found = Enumerable.Range(2, 20).Select(Function(i) s.Get("CityDictionaryadd.aspx?DictionaryID=" & i).Body).First(Function(b) b.Contains(">Aswan i13</textarea>"))
+        Assert.Contains(">&lt;b&gt;Columns&lt;/b&gt;</textarea>", found)
+    End Sub
+
+    <Fact>
+    Public Sub CopyOfAnUnknownRowGoesBackToTheListAndItsPostAddsTheRow()
         Dim s = Site.SignedIn()
         Dim answer = s.Get("CityDictionaryadd.aspx?DictionaryID=9999")
         Assert.Equal(302, answer.Status)
         Assert.EndsWith("CityDictionarylist.aspx", answer.Location)
-        Assert.Contains("<p class=""ewErrorMessage"">No records found</p>", s.Get("CityDictionaryadd.aspx").Body)
+        ' The form posted anyway keeps the unknown key: the row is added with no old row
+        Assert.Equal(302, s.Post("CityDictionaryadd.aspx", "a_add", "A", "x_CityID", "5", "x_LanguageID", "1", "x_zName", "Giza i13").Status)
+        Dim page = s.Get("CityDictionaryadd.aspx").Body
+        Assert.Contains("<p class=""ewErrorMessage"">No records found</p>", page)
+        Assert.Contains("<p class=""ewSuccessMessage"">Add succeeded</p>", page)
     End Sub
 
     <Fact>

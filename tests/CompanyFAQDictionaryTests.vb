@@ -31,6 +31,23 @@ Public Class CompanyFAQDictionaryTests
         Assert.Contains("<div>Question A</div>", print)
         Assert.Contains("<div>Question C</div>", print)
         Assert.DoesNotContain("ewGridUpperPanel", print)
+        Assert.DoesNotContain("ewRowLink", print)
+    End Sub
+
+    <Fact>
+    Public Sub RowsLinkToTheirKeysWithTheUsersRights()
+        Dim keys = Function(body As String, pattern As String) Text.RegularExpressions.Regex.Matches(body, pattern).Cast(Of Text.RegularExpressions.Match)().Select(Function(m) m.Groups(1).Value).ToArray()
+        Dim site = ShowMaster("i8 list FAQ")
+        Dim page = site.Get(List).Body
+        Dim rowKeys = keys(site.Get(List & "?a=gridedit").Body, "id=""x\d_DictionaryID"" value=""(\d+)""")
+        Assert.Equal(3, rowKeys.Length)
+        For Each link In {"view", "edit", "delete"}
+            Assert.Equal(rowKeys, keys(page, "<a class=""ewRowLink"" href=""CompanyFAQDictionary" & link & "\.aspx\?DictionaryID=(\d+)"">"))
+        Next
+        Dim staff = ShowMaster("i8 list FAQ", "staff").Get(List).Body
+        Assert.Equal(3, keys(staff, "CompanyFAQDictionaryview\.aspx\?DictionaryID=(\d+)").Length)
+        Assert.DoesNotContain("CompanyFAQDictionaryedit.aspx", staff)
+        Assert.DoesNotContain("CompanyFAQDictionarydelete.aspx", staff)
     End Sub
 
     <Fact>
@@ -57,6 +74,7 @@ Public Class CompanyFAQDictionaryTests
         Dim keys = Text.RegularExpressions.Regex.Matches(form, "name=""x\d_DictionaryID"" id=""x\d_DictionaryID"" value=""(\d+)""")
         Assert.Equal(2, keys.Count)
         Assert.Contains(">Old answer two</textarea>", form)
+        Assert.DoesNotContain("ewRowLink", form)
         Dim done = site.Post(List & "?a=gridedit", "a_list", "gridupdate", "key_count", "2",
             "x1_DictionaryID", keys(0).Groups(1).Value, "x1_LanguageID", "1", "x1_Question", "Edit me one", "x1_Answer", "Old answer one",
             "x2_DictionaryID", keys(1).Groups(1).Value, "x2_LanguageID", "1", "x2_Question", "Edit me two", "x2_Answer", "New answer two")

@@ -71,6 +71,15 @@ Public Class SocialNetworkTests
     End Sub
 
     <Fact>
+    Public Sub SortLinkWithoutATypeTogglesTheDirection()
+        Dim s = Site.SignedIn()
+        s.Get("SocialNetworklist.aspx?RecPerPage=all")
+        Dim sorted = Enumerable.Range(1, 25).Select(Function(i) "SN " & i.ToString("00")).ToArray()
+        Assert.Equal(sorted, Names(s.Get("SocialNetworklist.aspx?order=SocialNetworkName").Body))
+        Assert.Equal(sorted.Reverse().ToArray(), Names(s.Get("SocialNetworklist.aspx?order=SocialNetworkName").Body))
+    End Sub
+
+    <Fact>
     Public Sub RecPerPageAllShowsEveryRowAndIsKept()
         Dim s = Site.SignedIn()
         Dim total = Records(s.Get("SocialNetworklist.aspx?RecPerPage=all").Body)(2)

@@ -51,8 +51,9 @@ Partial Public Class AspNetMaker9_Travel_System_Centralized
             Return New SqlCommand("SELECT @@IDENTITY", Conn).ExecuteScalar()
         End Function
 
+        ' Nothing for a reader with no row
         Public Function GetRow(ByVal dr As SqlDataReader) As OrderedDictionary
-            If dr Is Nothing Then Return Nothing
+            If dr Is Nothing OrElse Not dr.HasRows Then Return Nothing
             Dim row As New OrderedDictionary
             For i As Integer = 0 To dr.FieldCount - 1
                 row(dr.GetName(i)) = dr(i)

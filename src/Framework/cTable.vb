@@ -303,7 +303,7 @@ Partial Public Class AspNetMaker9_Travel_System_Centralized
                 fld.Sort = ""
                 Exit Sub
             End If
-            Dim sortType As String = CurrentOrderType.ToUpper()
+            Dim sortType As String = UCase(CurrentOrderType)
             If sortType <> "ASC" AndAlso sortType <> "DESC" Then sortType = IIf(fld.Sort = "ASC", "DESC", "ASC")
             fld.Sort = sortType
             SessionOrderBy = "[" & fld.FldColumn & "] " & sortType
