@@ -17,6 +17,9 @@ Public Class CompanyFAQDeleteTests
         Assert.Contains("i7 delete FAQ one", page.Body)
         Assert.Contains("i7 delete FAQ two", page.Body)
         Assert.Contains("name=""key_m"" id=""key_m"" value=""" & two & """", page.Body)
+        ' The page object and its validation setting are client script, no include directive is written
+        Assert.Matches("<script[^>]*>\s*<!--\s*var CompanyFAQ_delete = new ew_Page\(""CompanyFAQ_delete""\);\s*CompanyFAQ_delete\.ValidateRequired = true;[^<]*</script>", page.Body)
+        Assert.DoesNotContain("#include", page.Body)
 
         Dim done = web.Post("CompanyFAQdelete.aspx", "key_m", one, "key_m", two, "a_delete", "D")
         Assert.Equal(302, done.Status)

@@ -39,9 +39,11 @@ Namespace ASP
         End Sub
 
         Private Sub RenderContent(ByVal writer As HtmlTextWriter, ByVal container As Control)
-            writer.Write(vbCrLf & "<!--#include file=""phpfn90.aspx"" -->" & vbCrLf & "<!--#include file=""CompanyFAQinfo.aspx"" -->" & vbCrLf & "<!--#include file=""ewmenu.ascx"" -->" & vbCrLf)
-            writer.Write(vbCrLf & "CompanyFAQ_delete.ValidateRequired = true; // uses JavaScript validation" & vbCrLf)
-            writer.Write("<!--#include file=""header.aspx"" -->" & vbCrLf)
+            ' The included framework and table class (phpfn90.aspx, CompanyFAQinfo.aspx) are compiled in;
+            ' the menu (ewmenu.ascx) and header (header.aspx) are not in the sources.
+            writer.Write(vbCrLf & "<script type=""text/javascript"">" & vbCrLf & "<!--" & vbCrLf & "var CompanyFAQ_delete = new ew_Page(""CompanyFAQ_delete"");" & vbCrLf)
+            writer.Write("CompanyFAQ_delete.ValidateRequired = true; // uses JavaScript validation" & vbCrLf)
+            writer.Write("//-->" & vbCrLf & "</script>" & vbCrLf)
 
             ' Load Recordset
             CompanyFAQ_delete.Recordset = CompanyFAQ_delete.LoadRecordset()
