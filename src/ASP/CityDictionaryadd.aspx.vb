@@ -53,7 +53,7 @@ Public Class CityDictionaryadd
         __w.Write(Language.Phrase("Add"))
         __w.Write("&nbsp;")
         __w.Write(Language.Phrase("TblTypeVIEW"))
-        __w.Write(CType(CityDictionary, Global.AspNetMaker9_Travel_System_Centralized.cTable).TableCaption)
+        __w.Write(CityDictionary.TableCaption)
         __w.Write("</p>" & vbCrLf & "<p class=""aspnetmaker""><a href=""")
         __w.Write(CityDictionary.ReturnUrl)
         __w.Write(""">")
@@ -66,7 +66,7 @@ Public Class CityDictionaryadd
         ' that name on post.
         If CityDictionary.CityID.Visible Then
             __w.Write(vbCrLf & vbTab & "<tr id=""r_CityID""")
-            __w.Write(CType(CityDictionary, Global.AspNetMaker9_Travel_System_Centralized.cTable).RowAttributes)
+            __w.Write(CityDictionary.RowAttributes)
             __w.Write(">" & vbCrLf & vbTab & vbTab & "<td class=""ewTableHeader"">")
             __w.Write(CityDictionary.CityID.FldCaption)
             __w.Write("</td>" & vbCrLf & vbTab & vbTab & "<td")
@@ -81,7 +81,7 @@ Public Class CityDictionaryadd
         End If
         If CityDictionary.LanguageID.Visible Then
             __w.Write(vbCrLf & vbTab & "<tr id=""r_LanguageID""")
-            __w.Write(CType(CityDictionary, Global.AspNetMaker9_Travel_System_Centralized.cTable).RowAttributes)
+            __w.Write(CityDictionary.RowAttributes)
             __w.Write(">" & vbCrLf & vbTab & vbTab & "<td class=""ewTableHeader"">")
             __w.Write(CityDictionary.LanguageID.FldCaption)
             __w.Write("</td>" & vbCrLf & vbTab & vbTab & "<td")
@@ -122,7 +122,7 @@ Public Class CityDictionaryadd
         End If
         If CityDictionary.zName.Visible Then
             __w.Write(vbCrLf & vbTab & "<tr id=""r_zName""")
-            __w.Write(CType(CityDictionary, Global.AspNetMaker9_Travel_System_Centralized.cTable).RowAttributes)
+            __w.Write(CityDictionary.RowAttributes)
             __w.Write(">" & vbCrLf & vbTab & vbTab & "<td class=""ewTableHeader"">")
             __w.Write(CityDictionary.zName.FldCaption)
             __w.Write("</td>" & vbCrLf & vbTab & vbTab & "<td")
@@ -137,7 +137,7 @@ Public Class CityDictionaryadd
         End If
         If CityDictionary.Summary.Visible Then
             __w.Write(vbCrLf & vbTab & "<tr id=""r_Summary""")
-            __w.Write(CType(CityDictionary, Global.AspNetMaker9_Travel_System_Centralized.cTable).RowAttributes)
+            __w.Write(CityDictionary.RowAttributes)
             __w.Write(">" & vbCrLf & vbTab & vbTab & "<td class=""ewTableHeader"">")
             __w.Write(CityDictionary.Summary.FldCaption)
             __w.Write("</td>" & vbCrLf & vbTab & vbTab & "<td")
@@ -152,7 +152,7 @@ Public Class CityDictionaryadd
         End If
         If CityDictionary.Details.Visible Then
             __w.Write(vbCrLf & vbTab & "<tr id=""r_Details""")
-            __w.Write(CType(CityDictionary, Global.AspNetMaker9_Travel_System_Centralized.cTable).RowAttributes)
+            __w.Write(CityDictionary.RowAttributes)
             __w.Write(">" & vbCrLf & vbTab & vbTab & "<td class=""ewTableHeader"">")
             __w.Write(CityDictionary.Details.FldCaption)
             __w.Write("</td>" & vbCrLf & vbTab & vbTab & "<td")

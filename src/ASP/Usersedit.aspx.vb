@@ -63,7 +63,7 @@ Public Class Usersedit
         __w.Write(Language.Phrase("Edit"))
         __w.Write("&nbsp;")
         __w.Write(Language.Phrase("TblTypeTABLE"))
-        __w.Write(CType(Users, cTable).TableCaption)
+        __w.Write(Users.TableCaption)
         __w.Write("</p>" & vbCrLf & "<p class=""aspnetmaker""><a href=""")
         __w.Write(Users.ReturnUrl)
         __w.Write(""">")
@@ -74,7 +74,7 @@ Public Class Usersedit
         Me.WriteUTF8ResourceString(__w, 8899, 416, True)
         If Users.FullName.Visible Then
             __w.Write(vbCrLf & vbTab & "<tr id=""r_FullName""")
-            __w.Write(CType(Users, cTable).RowAttributes)
+            __w.Write(Users.RowAttributes)
             __w.Write(">" & vbCrLf & vbTab & vbTab & "<td class=""ewTableHeader"">")
             __w.Write(Users.FullName.FldCaption)
             __w.Write(Language.Phrase("FieldRequiredIndicator"))
@@ -90,7 +90,7 @@ Public Class Usersedit
         End If
         If Users.JobTitle.Visible Then
             __w.Write(vbCrLf & vbTab & "<tr id=""r_JobTitle""")
-            __w.Write(CType(Users, cTable).RowAttributes)
+            __w.Write(Users.RowAttributes)
             __w.Write(">" & vbCrLf & vbTab & vbTab & "<td class=""ewTableHeader"">")
             __w.Write(Users.JobTitle.FldCaption)
             __w.Write(Language.Phrase("FieldRequiredIndicator"))
@@ -106,7 +106,7 @@ Public Class Usersedit
         End If
         If Users.zEmail.Visible Then
             __w.Write(vbCrLf & vbTab & "<tr id=""r_zEmail""")
-            __w.Write(CType(Users, cTable).RowAttributes)
+            __w.Write(Users.RowAttributes)
             __w.Write(">" & vbCrLf & vbTab & vbTab & "<td class=""ewTableHeader"">")
             __w.Write(Users.zEmail.FldCaption)
             __w.Write(Language.Phrase("FieldRequiredIndicator"))
@@ -122,7 +122,7 @@ Public Class Usersedit
         End If
         If Users.Mobile.Visible Then
             __w.Write(vbCrLf & vbTab & "<tr id=""r_Mobile""")
-            __w.Write(CType(Users, cTable).RowAttributes)
+            __w.Write(Users.RowAttributes)
             __w.Write(">" & vbCrLf & vbTab & vbTab & "<td class=""ewTableHeader"">")
             __w.Write(Users.Mobile.FldCaption)
             __w.Write(Language.Phrase("FieldRequiredIndicator"))
@@ -138,7 +138,7 @@ Public Class Usersedit
         End If
         If Users.Username.Visible Then
             __w.Write(vbCrLf & vbTab & "<tr id=""r_Username""")
-            __w.Write(CType(Users, cTable).RowAttributes)
+            __w.Write(Users.RowAttributes)
             __w.Write(">" & vbCrLf & vbTab & vbTab & "<td class=""ewTableHeader"">")
             __w.Write(Users.Username.FldCaption)
             __w.Write(Language.Phrase("FieldRequiredIndicator"))
@@ -154,7 +154,7 @@ Public Class Usersedit
         End If
         If Users.Password.Visible Then
             __w.Write(vbCrLf & vbTab & "<tr id=""r_Password""")
-            __w.Write(CType(Users, cTable).RowAttributes)
+            __w.Write(Users.RowAttributes)
             __w.Write(">" & vbCrLf & vbTab & vbTab & "<td class=""ewTableHeader"">")
             __w.Write(Users.Password.FldCaption)
             __w.Write(Language.Phrase("FieldRequiredIndicator"))
@@ -170,7 +170,7 @@ Public Class Usersedit
         End If
         If Users.UserLevel.Visible Then
             __w.Write(vbCrLf & vbTab & "<tr id=""r_UserLevel""")
-            __w.Write(CType(Users, cTable).RowAttributes)
+            __w.Write(Users.RowAttributes)
             __w.Write(">" & vbCrLf & vbTab & vbTab & "<td class=""ewTableHeader"">")
             __w.Write(Users.UserLevel.FldCaption)
             __w.Write(Language.Phrase("FieldRequiredIndicator"))
@@ -215,7 +215,7 @@ Public Class Usersedit
         End If
         If Users.AgentID.Visible Then
             __w.Write(vbCrLf & vbTab & "<tr id=""r_AgentID""")
-            __w.Write(CType(Users, cTable).RowAttributes)
+            __w.Write(Users.RowAttributes)
             __w.Write(">" & vbCrLf & vbTab & vbTab & "<td class=""ewTableHeader"">")
             __w.Write(Users.AgentID.FldCaption)
             __w.Write(Language.Phrase("FieldRequiredIndicator"))
@@ -260,7 +260,7 @@ Public Class Usersedit
         End If
         If Users.CompanyID.Visible Then
             __w.Write(vbCrLf & vbTab & "<tr id=""r_CompanyID""")
-            __w.Write(CType(Users, cTable).RowAttributes)
+            __w.Write(Users.RowAttributes)
             __w.Write(">" & vbCrLf & vbTab & vbTab & "<td class=""ewTableHeader"">")
             __w.Write(Users.CompanyID.FldCaption)
             __w.Write(Language.Phrase("FieldRequiredIndicator"))
@@ -360,7 +360,7 @@ Public Class Usersedit
         End If
         If Users.UserTypeID.Visible Then
             __w.Write(vbCrLf & vbTab & "<tr id=""r_UserTypeID""")
-            __w.Write(CType(Users, cTable).RowAttributes)
+            __w.Write(Users.RowAttributes)
             __w.Write(">" & vbCrLf & vbTab & vbTab & "<td class=""ewTableHeader"">")
             __w.Write(Users.UserTypeID.FldCaption)
             __w.Write("</td>" & vbCrLf & vbTab & vbTab & "<td")
