@@ -372,7 +372,7 @@ Partial Public Class CityDictionaryadd
             End Select
 
             ' Render row based on row type
-            CityDictionary.RowType = 2 ' Render add type
+            CityDictionary.RowType = EW_ROWTYPE_ADD ' Render add type
 
             ' Render row
             CityDictionary.ResetAttrs()
@@ -551,7 +551,7 @@ Partial Public Class CityDictionaryadd
             '  View  Row
             '
 
-            If CityDictionary.RowType = 1 Then ' View row
+            If CityDictionary.RowType = EW_ROWTYPE_VIEW Then ' View row
 
                 ' DictionaryID
                 CityDictionary.DictionaryID.ViewValue = CityDictionary.DictionaryID.CurrentValue
@@ -698,7 +698,7 @@ Partial Public Class CityDictionaryadd
                 '  Add Row
                 '
 
-            ElseIf CityDictionary.RowType = 2 Then ' Add row
+            ElseIf CityDictionary.RowType = EW_ROWTYPE_ADD Then ' Add row
 
                 ' CityID
                 CityDictionary.CityID.EditCustomAttributes = ""
@@ -758,12 +758,12 @@ Partial Public Class CityDictionaryadd
                 ' Date_Add
                 CityDictionary.Date_Add.HrefValue = ""
             End If
-            ' Field titles are set up only for add, edit and search rows. Row type 6 skips
+            ' Field titles are set up only for add, edit and search rows. The aggregate-init row skips
             ' Row_Rendered.
-            If CityDictionary.RowType = 2 OrElse CityDictionary.RowType = 3 OrElse CityDictionary.RowType = 4 Then ' Add, edit or search row
+            If CityDictionary.RowType = EW_ROWTYPE_ADD OrElse CityDictionary.RowType = EW_ROWTYPE_EDIT OrElse CityDictionary.RowType = EW_ROWTYPE_SEARCH Then ' Add, edit or search row
                 CityDictionary.SetupFieldTitles()
             End If
-            If CityDictionary.RowType <> 6 Then
+            If CityDictionary.RowType <> EW_ROWTYPE_AGGREGATEINIT Then
                 CityDictionary.Row_Rendered()
             End If
         End Sub

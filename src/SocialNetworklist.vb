@@ -834,7 +834,7 @@ Partial Public Class SocialNetworklist
             SocialNetwork.Row_Rendering()
 
             ' Render view codes
-            If SocialNetwork.RowType = 1 Then ' View row
+            If SocialNetwork.RowType = EW_ROWTYPE_VIEW Then ' View row
 
                 ' SocialNetworkName
                 SocialNetwork.SocialNetworkName.ViewValue = SocialNetwork.SocialNetworkName.CurrentValue
@@ -934,7 +934,7 @@ Partial Public Class SocialNetworklist
             End If
 
             ' Call Row_Rendered event
-            If SocialNetwork.RowType <> 6 Then ' Not aggregate init row
+            If SocialNetwork.RowType <> EW_ROWTYPE_AGGREGATEINIT Then ' Not aggregate init row
                 SocialNetwork.Row_Rendered()
             End If
         End Sub

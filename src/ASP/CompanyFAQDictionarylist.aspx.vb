@@ -446,9 +446,9 @@ Namespace ASP
                 ElseIf Not CompanyFAQDictionary.AllowAddDeleteRow AndAlso CompanyFAQDictionary_list.StopRec = 0 Then
                     CompanyFAQDictionary_list.StopRec = CompanyFAQDictionary.GridAddRowCount
                 End If
-                ' RowType 6 is set and RenderRow is called once before the body rows. Each row
-                ' then sets its own RowType: 1 for view, 2 for insert inputs, 3 for edit inputs.
-                CompanyFAQDictionary.RowType = 6
+                ' The aggregate-init row type is set and RenderRow is called once before the body rows. Each row
+                ' then sets its own RowType: view, add (insert inputs) or edit (edit inputs).
+                CompanyFAQDictionary.RowType = EW_ROWTYPE_AGGREGATEINIT
                 CompanyFAQDictionary.ResetAttrs()
                 CompanyFAQDictionary_list.RenderRow()
                 CompanyFAQDictionary_list.RowCnt = 0
@@ -497,8 +497,8 @@ Namespace ASP
                         Else
                             CompanyFAQDictionary_list.LoadRowValues(CompanyFAQDictionary_list.Recordset)
                         End If
-                        CompanyFAQDictionary.RowType = 1
-                        If CompanyFAQDictionary.CurrentAction = "gridadd" Then CompanyFAQDictionary.RowType = 2
+                        CompanyFAQDictionary.RowType = EW_ROWTYPE_VIEW
+                        If CompanyFAQDictionary.CurrentAction = "gridadd" Then CompanyFAQDictionary.RowType = EW_ROWTYPE_ADD
                         ' After a cancelled grid add, each row is refilled from its posted values
                         ' through RestoreCurrentRowFormValues. Rows flagged with k_blankrow are
                         ' left with their defaults.
@@ -506,23 +506,23 @@ Namespace ASP
                         If CompanyFAQDictionary.CurrentAction = "gridedit" Then
                             If CompanyFAQDictionary.EventCancelled Then CompanyFAQDictionary_list.RestoreCurrentRowFormValues(CompanyFAQDictionary_list.RowIndex)
                             ' In a grid edit, a row whose posted k_action is insert is drawn as a
-                            ' new row (RowType 2). Every other row is drawn as an edit row
-                            ' (RowType 3).
+                            ' new row (EW_ROWTYPE_ADD). Every other row is drawn as an edit row
+                            ' (EW_ROWTYPE_EDIT).
                             If CompanyFAQDictionary_list.RowAction = "insert" Then
-                                CompanyFAQDictionary.RowType = 2
+                                CompanyFAQDictionary.RowType = EW_ROWTYPE_ADD
                             Else
-                                CompanyFAQDictionary.RowType = 3
+                                CompanyFAQDictionary.RowType = EW_ROWTYPE_EDIT
                             End If
                         End If
                         If CompanyFAQDictionary.CurrentAction = "gridedit" Then
-                            If CompanyFAQDictionary.RowType = 3 OrElse CompanyFAQDictionary.RowType = 2 Then
+                            If CompanyFAQDictionary.RowType = EW_ROWTYPE_EDIT OrElse CompanyFAQDictionary.RowType = EW_ROWTYPE_ADD Then
                                 If CompanyFAQDictionary.EventCancelled Then CompanyFAQDictionary_list.RestoreCurrentRowFormValues(CompanyFAQDictionary_list.RowIndex)
                             End If
                         End If
-                        If CompanyFAQDictionary.RowType = 3 Then
+                        If CompanyFAQDictionary.RowType = EW_ROWTYPE_EDIT Then
                             CompanyFAQDictionary_list.EditRowCnt += 1
                         End If
-                        If CompanyFAQDictionary.RowType = 2 OrElse CompanyFAQDictionary.RowType = 3 Then
+                        If CompanyFAQDictionary.RowType = EW_ROWTYPE_ADD OrElse CompanyFAQDictionary.RowType = EW_ROWTYPE_EDIT Then
                             ' Only the edit action adds this.edit=true and the ewTableEditRow
                             ' class. Grid add and grid edit rows get the ordinary mouse handlers.
                             If CompanyFAQDictionary.CurrentAction = "edit" Then
@@ -555,7 +555,7 @@ Namespace ASP
                                 __w.Write(vbCrLf & vbTab & vbTab & "<td")
                                 __w.Write(CompanyFAQDictionary.LanguageID.CellAttributes)
                                 __w.Write(">" & vbCrLf)
-                                If CompanyFAQDictionary.RowType = 2 Then
+                                If CompanyFAQDictionary.RowType = EW_ROWTYPE_ADD Then
                                     __w.Write(vbCrLf & "<select id=""x")
                                     __w.Write(CompanyFAQDictionary_list.RowIndex)
                                     __w.Write("_LanguageID"" name=""x")
@@ -598,7 +598,7 @@ Namespace ASP
                                     __w.Write(AspNetMaker9_Travel_System_Centralized.ew_HtmlEncode(CompanyFAQDictionary.LanguageID.OldValue))
                                     __w.Write(""" />" & vbCrLf)
                                 End If
-                                If CompanyFAQDictionary.RowType = 3 Then
+                                If CompanyFAQDictionary.RowType = EW_ROWTYPE_EDIT Then
                                     __w.Write(vbCrLf & "<select id=""x")
                                     __w.Write(CompanyFAQDictionary_list.RowIndex)
                                     __w.Write("_LanguageID"" name=""x")
@@ -629,7 +629,7 @@ Namespace ASP
                                     If emptywrk Then CompanyFAQDictionary.LanguageID.OldValue = ""
                                     __w.Write(vbCrLf & "</select>" & vbCrLf)
                                 End If
-                                If CompanyFAQDictionary.RowType = 1 Then
+                                If CompanyFAQDictionary.RowType = EW_ROWTYPE_VIEW Then
                                     __w.Write(vbCrLf & "<div")
                                     __w.Write(CompanyFAQDictionary.LanguageID.ViewAttributes)
                                     __w.Write(">")
@@ -647,7 +647,7 @@ Namespace ASP
                                 ' Insert rows carry the previous DictionaryID in an o-prefixed
                                 ' field. Edit rows below carry the current key in an x-prefixed
                                 ' field so the posted row can be matched to its record.
-                                If CompanyFAQDictionary.RowType = 2 Then
+                                If CompanyFAQDictionary.RowType = EW_ROWTYPE_ADD Then
                                     __w.Write(vbCrLf & "<input type=""hidden"" name=""o")
                                     __w.Write(CompanyFAQDictionary_list.RowIndex)
                                     __w.Write("_DictionaryID"" id=""o")
@@ -656,7 +656,7 @@ Namespace ASP
                                     __w.Write(AspNetMaker9_Travel_System_Centralized.ew_HtmlEncode(CompanyFAQDictionary.DictionaryID.OldValue))
                                     __w.Write(""" />" & vbCrLf)
                                 End If
-                                If CompanyFAQDictionary.RowType = 3 Then
+                                If CompanyFAQDictionary.RowType = EW_ROWTYPE_EDIT Then
                                     __w.Write(vbCrLf & "<input type=""hidden"" name=""x")
                                     __w.Write(CompanyFAQDictionary_list.RowIndex)
                                     __w.Write("_DictionaryID"" id=""x")
@@ -671,10 +671,10 @@ Namespace ASP
                                 __w.Write(vbCrLf & vbTab & vbTab & "<td")
                                 __w.Write(CompanyFAQDictionary.Question.CellAttributes)
                                 __w.Write(">" & vbCrLf)
-                                ' Insert rows, RowType 2, pair every input with an o{n} hidden
-                                ' field holding the old value. Edit rows, RowType 3, write only
+                                ' Insert rows, EW_ROWTYPE_ADD, pair every input with an o{n} hidden
+                                ' field holding the old value. Edit rows, EW_ROWTYPE_EDIT, write only
                                 ' the x{n} input.
-                                If CompanyFAQDictionary.RowType = 2 Then
+                                If CompanyFAQDictionary.RowType = EW_ROWTYPE_ADD Then
                                     __w.Write(vbCrLf & "<textarea name=""x")
                                     __w.Write(CompanyFAQDictionary_list.RowIndex)
                                     __w.Write("_Question"" id=""x")
@@ -691,7 +691,7 @@ Namespace ASP
                                     __w.Write(AspNetMaker9_Travel_System_Centralized.ew_HtmlEncode(CompanyFAQDictionary.Question.OldValue))
                                     __w.Write(""" />" & vbCrLf)
                                 End If
-                                If CompanyFAQDictionary.RowType = 3 Then
+                                If CompanyFAQDictionary.RowType = EW_ROWTYPE_EDIT Then
                                     __w.Write(vbCrLf & "<textarea name=""x")
                                     __w.Write(CompanyFAQDictionary_list.RowIndex)
                                     __w.Write("_Question"" id=""x")
@@ -702,7 +702,7 @@ Namespace ASP
                                     __w.Write(CompanyFAQDictionary.Question.EditValue)
                                     __w.Write("</textarea>" & vbCrLf)
                                 End If
-                                If CompanyFAQDictionary.RowType = 1 Then
+                                If CompanyFAQDictionary.RowType = EW_ROWTYPE_VIEW Then
                                     __w.Write(vbCrLf & "<div")
                                     __w.Write(CompanyFAQDictionary.Question.ViewAttributes)
                                     __w.Write(">")
@@ -715,7 +715,7 @@ Namespace ASP
                                 __w.Write(vbCrLf & vbTab & vbTab & "<td")
                                 __w.Write(CompanyFAQDictionary.Answer.CellAttributes)
                                 __w.Write(">" & vbCrLf)
-                                If CompanyFAQDictionary.RowType = 2 Then
+                                If CompanyFAQDictionary.RowType = EW_ROWTYPE_ADD Then
                                     __w.Write(vbCrLf & "<textarea name=""x")
                                     __w.Write(CompanyFAQDictionary_list.RowIndex)
                                     __w.Write("_Answer"" id=""x")
@@ -748,7 +748,7 @@ Namespace ASP
                                     __w.Write(AspNetMaker9_Travel_System_Centralized.ew_HtmlEncode(CompanyFAQDictionary.Answer.OldValue))
                                     __w.Write(""" />" & vbCrLf)
                                 End If
-                                If CompanyFAQDictionary.RowType = 3 Then
+                                If CompanyFAQDictionary.RowType = EW_ROWTYPE_EDIT Then
                                     __w.Write(vbCrLf & "<textarea name=""x")
                                     __w.Write(CompanyFAQDictionary_list.RowIndex)
                                     __w.Write("_Answer"" id=""x")
@@ -774,7 +774,7 @@ Namespace ASP
                                     End If
                                     __w.Write(vbCrLf & "-->" & vbCrLf & "</script>" & vbCrLf)
                                 End If
-                                If CompanyFAQDictionary.RowType = 1 Then
+                                If CompanyFAQDictionary.RowType = EW_ROWTYPE_VIEW Then
                                     __w.Write(vbCrLf & "<div")
                                     __w.Write(CompanyFAQDictionary.Answer.ViewAttributes)
                                     __w.Write(">")
@@ -802,7 +802,7 @@ Namespace ASP
                         CompanyFAQDictionary.RowAttrs("data-rowindex") = CompanyFAQDictionary_list.RowIndex
                         CompanyFAQDictionary.RowAttrs("id") = "r" & CompanyFAQDictionary_list.RowIndex & "_CompanyFAQDictionary"
                     End If
-                    CompanyFAQDictionary.RowType = 2
+                    CompanyFAQDictionary.RowType = EW_ROWTYPE_ADD
                     CompanyFAQDictionary_list.RenderRow()
                     CompanyFAQDictionary_list.RenderListOptions()
                     ' The id is overwritten after RenderRow. The r$rowindex$ id set above only

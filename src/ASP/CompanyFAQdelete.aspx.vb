@@ -106,7 +106,7 @@ Namespace ASP
 
                 ' Init row class and style
                 CompanyFAQ.ResetAttrs()
-                CompanyFAQ.RowType = 1
+                CompanyFAQ.RowType = EW_ROWTYPE_VIEW
 
                 ' Get the field contents
                 CompanyFAQ_delete.LoadRowValues(CompanyFAQ_delete.Recordset)

@@ -306,8 +306,8 @@ Namespace ASP
                 End If
 
                 ' Initialize aggregate
-                SocialNetwork.RowType = 6
-                ' RowType has just been set to 6, so this reset and render go through the
+                SocialNetwork.RowType = EW_ROWTYPE_AGGREGATEINIT
+                ' RowType has just been set to aggregate init, so this reset and render go through the
                 ' aggregate setting before any data row is drawn.
                 SocialNetwork.ResetAttrs()
                 SocialNetwork_list.RenderRow()
@@ -344,7 +344,7 @@ Namespace ASP
                         End If
                         ' The view row type has to be set before RenderRow, which formats the
                         ' values for this mode.
-                        SocialNetwork.RowType = 1 ' Render view
+                        SocialNetwork.RowType = EW_ROWTYPE_VIEW ' Render view
 
                         ' Set up row attributes
                         ew_SetAttr(SocialNetwork.RowAttrs, New String(,) {{"onmouseover", "ew_MouseOver(event, this);"}, {"onmouseout", "ew_MouseOut(event, this);"}, {"onclick", "ew_Click(event, this);"}})

@@ -192,7 +192,7 @@ WebsiteInfoSocialNetwork_list.ListOptions.Render("header", "right")
   End If
 
   ' Initialize aggregate
-  WebsiteInfoSocialNetwork.RowType = 6 ' Init aggregate row
+  WebsiteInfoSocialNetwork.RowType = EW_ROWTYPE_AGGREGATEINIT ' Init aggregate row
   WebsiteInfoSocialNetwork.ResetAttrs()
   WebsiteInfoSocialNetwork_list.RenderRow()
   WebsiteInfoSocialNetwork_list.RowCnt = 0
@@ -214,7 +214,7 @@ WebsiteInfoSocialNetwork_list.ListOptions.Render("header", "right")
     Else
       WebsiteInfoSocialNetwork_list.LoadRowValues(WebsiteInfoSocialNetwork_list.Recordset) ' Load row values
     End If
-    WebsiteInfoSocialNetwork.RowType = 1 ' Render view
+    WebsiteInfoSocialNetwork.RowType = EW_ROWTYPE_VIEW ' Render view
     ew_SetAttr(WebsiteInfoSocialNetwork.RowAttrs, New String(,) {{"onmouseover", "ew_MouseOver(event, this);"}, {"onmouseout", "ew_MouseOut(event, this);"}, {"onclick", "ew_Click(event, this);"}}) ' Add row attributes
     WebsiteInfoSocialNetwork_list.RenderRow()
 
