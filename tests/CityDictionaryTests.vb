@@ -11,12 +11,12 @@ Public Class CityDictionaryTests
         Dim copy = s.Get("CityDictionaryadd.aspx?DictionaryID=1").Body
         Assert.Contains(">Cairo</textarea>", copy)
         Assert.Contains("<option value=""2"" selected=""selected"">", copy)
-        Dim added = s.Post("CityDictionaryadd.aspx", "a_add", "A", "x_CityID", "8", "x_LanguageID", "1", "x_zName", "Luxor i4", "x_Summary", "Temples", "x_Details", "Old")
+        Dim added = s.Post("CityDictionaryadd.aspx", "a_add", "A", "x_CityID", "8", "x_LanguageID", "1", "x_zName", "Luxor", "x_Summary", "Temples", "x_Details", "Old")
         Assert.Equal(302, added.Status)
         Assert.EndsWith("CityDictionarylist.aspx", added.Location)
         Assert.Contains("<p class=""ewSuccessMessage"">Add succeeded</p>", s.Get("CityDictionaryadd.aspx").Body)
         ' The new row can be copied in its turn
-        Dim found = Enumerable.Range(2, 20).Select(Function(i) s.Get("CityDictionaryadd.aspx?DictionaryID=" & i).Body).First(Function(b) b.Contains(">Luxor i4</textarea>"))
+        Dim found = Enumerable.Range(2, 20).Select(Function(i) s.Get("CityDictionaryadd.aspx?DictionaryID=" & i).Body).First(Function(b) b.Contains(">Luxor</textarea>"))
         Assert.Contains(">Temples</textarea>", found)
         Assert.Contains("name=""x_CityID"" id=""x_CityID"" size=""30"" value=""8""", found)
     End Sub

@@ -11,11 +11,11 @@ Public Class CompanyFAQDeleteTests
     <Fact>
     Public Sub DeletesTheRecordsPosted()
         Dim web = Site.SignedIn()
-        Dim one = IdOf(web, "i7 delete FAQ one"), two = IdOf(web, "i7 delete FAQ two"), kept = IdOf(web, "i7 delete FAQ kept")
+        Dim one = IdOf(web, "delete FAQ one"), two = IdOf(web, "delete FAQ two"), kept = IdOf(web, "delete FAQ kept")
         Dim page = web.Post("CompanyFAQdelete.aspx", "key_m", one, "key_m", two)
         Assert.Equal(200, page.Status)
-        Assert.Contains("i7 delete FAQ one", page.Body)
-        Assert.Contains("i7 delete FAQ two", page.Body)
+        Assert.Contains("delete FAQ one", page.Body)
+        Assert.Contains("delete FAQ two", page.Body)
         Assert.Contains("name=""key_m"" id=""key_m"" value=""" & two & """", page.Body)
         ' The page object and its validation setting are client script, no include directive is written
         Assert.Matches("<script[^>]*>\s*<!--\s*var CompanyFAQ_delete = new ew_Page\(""CompanyFAQ_delete""\);\s*CompanyFAQ_delete\.ValidateRequired = true;[^<]*</script>", page.Body)

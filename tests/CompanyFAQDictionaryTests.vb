@@ -14,9 +14,9 @@ Public Class CompanyFAQDictionaryTests
 
     <Fact>
     Public Sub ListsTheEntriesOfOneFaqUnderItsMaster()
-        Dim site = ShowMaster("i8 list FAQ", "staff")
+        Dim site = ShowMaster("list FAQ", "staff")
         Dim page = site.Get(List).Body
-        Assert.Contains("<td>i8 list FAQ</td><td>7</td><td>Y</td>", page)
+        Assert.Contains("<td>list FAQ</td><td>7</td><td>Y</td>", page)
         Assert.Contains("<a href=""CompanyFAQlist.aspx"">Back to master page</a>", page)
         Assert.Contains("<div>Arabic</div>", page)
         Assert.Contains("Records&nbsp;1&nbsp;to&nbsp;3&nbsp;of&nbsp;3", page)
@@ -27,7 +27,7 @@ Public Class CompanyFAQDictionaryTests
         Assert.Contains("Records&nbsp;3&nbsp;to&nbsp;3&nbsp;of&nbsp;3", second)
         Assert.Contains("<div>Question A</div>", second)
         Dim print = site.Get(List & "?export=print").Body
-        Assert.Contains("<td>i8 list FAQ</td>", print)
+        Assert.Contains("<td>list FAQ</td>", print)
         Assert.Contains("<div>Question A</div>", print)
         Assert.Contains("<div>Question C</div>", print)
         Assert.DoesNotContain("ewGridUpperPanel", print)
@@ -37,14 +37,14 @@ Public Class CompanyFAQDictionaryTests
     <Fact>
     Public Sub RowsLinkToTheirKeysWithTheUsersRights()
         Dim keys = Function(body As String, pattern As String) Text.RegularExpressions.Regex.Matches(body, pattern).Cast(Of Text.RegularExpressions.Match)().Select(Function(m) m.Groups(1).Value).ToArray()
-        Dim site = ShowMaster("i8 list FAQ")
+        Dim site = ShowMaster("list FAQ")
         Dim page = site.Get(List).Body
         Dim rowKeys = keys(site.Get(List & "?a=gridedit").Body, "id=""x\d_DictionaryID"" value=""(\d+)""")
         Assert.Equal(3, rowKeys.Length)
         For Each link In {"view", "edit", "delete"}
             Assert.Equal(rowKeys, keys(page, "<a class=""ewRowLink"" href=""CompanyFAQDictionary" & link & "\.aspx\?DictionaryID=(\d+)"">"))
         Next
-        Dim staff = ShowMaster("i8 list FAQ", "staff").Get(List).Body
+        Dim staff = ShowMaster("list FAQ", "staff").Get(List).Body
         Assert.Equal(3, keys(staff, "CompanyFAQDictionaryview\.aspx\?DictionaryID=(\d+)").Length)
         Assert.DoesNotContain("CompanyFAQDictionaryedit.aspx", staff)
         Assert.DoesNotContain("CompanyFAQDictionarydelete.aspx", staff)
@@ -52,7 +52,7 @@ Public Class CompanyFAQDictionaryTests
 
     <Fact>
     Public Sub GridAddInsertsTheFilledRowsUnderTheMaster()
-        Dim site = ShowMaster("i8 grid add FAQ")
+        Dim site = ShowMaster("grid add FAQ")
         Dim form = site.Get(List & "?a=gridadd").Body
         Assert.Contains("name=""x5_Question""", form)
         Assert.Contains("value=""gridinsert""", form)
@@ -69,7 +69,7 @@ Public Class CompanyFAQDictionaryTests
 
     <Fact>
     Public Sub GridEditUpdatesTheChangedRows()
-        Dim site = ShowMaster("i8 grid edit FAQ")
+        Dim site = ShowMaster("grid edit FAQ")
         Dim form = site.Get(List & "?a=gridedit").Body
         Dim keys = Text.RegularExpressions.Regex.Matches(form, "name=""x\d_DictionaryID"" id=""x\d_DictionaryID"" value=""(\d+)""")
         Assert.Equal(2, keys.Count)
@@ -87,7 +87,7 @@ Public Class CompanyFAQDictionaryTests
 
     <Fact>
     Public Sub CancelLeavesEitherGridMode()
-        Dim site = ShowMaster("i8 list FAQ")
+        Dim site = ShowMaster("list FAQ")
         For Each mode In {"gridadd", "gridedit"}
             Assert.Contains("name=""a_list""", site.Get(List & "?a=" & mode).Body)
             Dim page = site.Get(List & "?a=cancel").Body
@@ -98,7 +98,7 @@ Public Class CompanyFAQDictionaryTests
 
     <Fact>
     Public Sub GridInsertWithAFilledRowLackingARequiredValueIsRefused()
-        Dim site = ShowMaster("i8 refused FAQ")
+        Dim site = ShowMaster("refused FAQ")
         Dim page = site.Post(List & "?a=gridadd", "a_list", "gridinsert", "key_count", "2",
             "x1_LanguageID", "1", "x1_Question", "Kept back", "x1_Answer", "",
             "x2_LanguageID", "2", "x2_Question", "", "x2_Answer", "No question").Body
@@ -110,7 +110,7 @@ Public Class CompanyFAQDictionaryTests
 
     <Fact>
     Public Sub PagingPastTheEndShowsTheLastPage()
-        Dim site = ShowMaster("i8 list FAQ")
+        Dim site = ShowMaster("list FAQ")
         site.Get(List & "?RecPerPage=2")
         site.Get(List & "?order=Question&ordertype=ASC")
         Dim page = site.Get(List & "?start=99").Body

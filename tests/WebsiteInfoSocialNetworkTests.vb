@@ -1,5 +1,5 @@
 ' The WebsiteInfoSocialNetwork list page (rows from tests/data/websiteinfosocialnetwork.sql:
-' 1 I9 Beta /c sort 1 shown, 2 I9 Gamma /a sort 3 hidden, 3 I9 Alpha /b sort 2 shown).
+' 1 Linked Beta /c sort 1 shown, 2 Linked Gamma /a sort 3 hidden, 3 Linked Alpha /b sort 2 shown).
 Public Class WebsiteInfoSocialNetworkTests
     Private Const Page As String = "WebsiteInfoSocialNetworklist.aspx"
 
@@ -9,7 +9,7 @@ Public Class WebsiteInfoSocialNetworkTests
 
         Dim admin = Site.SignedIn()
         Dim body = admin.Get(Page).Body
-        For Each t In {"I9 Alpha", "I9 Beta", "I9 Gamma", "https://i9.example/a", "Records&nbsp;1&nbsp;to&nbsp;3&nbsp;of&nbsp;3",
+        For Each t In {"Linked Alpha", "Linked Beta", "Linked Gamma", "https://social.example/a", "Records&nbsp;1&nbsp;to&nbsp;3&nbsp;of&nbsp;3",
                           "WebsiteInfoSocialNetworkview.aspx?WebsiteInfoSocialNetworkID=2", "WebsiteInfoSocialNetworkedit.aspx?WebsiteInfoSocialNetworkID=2",
                           "WebsiteInfoSocialNetworkdelete.aspx?WebsiteInfoSocialNetworkID=2", "WebsiteInfoSocialNetworkadd.aspx", "?export=print"}
             Assert.Contains(t, body)
@@ -17,14 +17,14 @@ Public Class WebsiteInfoSocialNetworkTests
 
         body = admin.Get(Page & "?RecPerPage=2").Body
         Assert.Contains("Records&nbsp;1&nbsp;to&nbsp;2&nbsp;of&nbsp;3", body)
-        Assert.DoesNotContain("I9 Alpha", body)
+        Assert.DoesNotContain("Linked Alpha", body)
         body = admin.Get(Page & "?start=9").Body ' past the end: back to the last page
-        Assert.Contains("I9 Alpha", body)
-        Assert.DoesNotContain("I9 Beta", body)
+        Assert.Contains("Linked Alpha", body)
+        Assert.DoesNotContain("Linked Beta", body)
 
         body = admin.Get(Page & "?export=print").Body
-        Assert.Contains("I9 Alpha", body)
-        Assert.Contains("I9 Beta", body)
+        Assert.Contains("Linked Alpha", body)
+        Assert.Contains("Linked Beta", body)
         Assert.DoesNotContain("ewRowLink", body)
         Assert.DoesNotContain("RecPerPage", body)
 
@@ -38,9 +38,9 @@ Public Class WebsiteInfoSocialNetworkTests
     <Fact>
     Public Sub SortsOnEachOfItsFourColumns()
         Dim s = Site.SignedIn()
-        ' Each column's ascending order of the rows; Show puts the hidden row (I9 Gamma) before the two shown
-        For Each c In {({"SocialNetworkID", "I9 Alpha", "I9 Beta", "I9 Gamma"}), ({"Link", "I9 Gamma", "I9 Alpha", "I9 Beta"}),
-                       ({"Sort", "I9 Beta", "I9 Alpha", "I9 Gamma"}), ({"Show", "I9 Gamma", "I9 Beta", "I9 Beta"})}
+        ' Each column's ascending order of the rows; Show puts the hidden row (Linked Gamma) before the two shown
+        For Each c In {({"SocialNetworkID", "Linked Alpha", "Linked Beta", "Linked Gamma"}), ({"Link", "Linked Gamma", "Linked Alpha", "Linked Beta"}),
+                       ({"Sort", "Linked Beta", "Linked Alpha", "Linked Gamma"}), ({"Show", "Linked Gamma", "Linked Beta", "Linked Beta"})}
             Dim body = s.Get(Page & "?order=" & c(0) & "&ordertype=ASC").Body
             Assert.Contains("sortup.gif", body)
             Assert.Contains("order=" & c(0) & "&ordertype=DESC", body)
