@@ -50,31 +50,18 @@ Partial Public Class CompanyFAQDictionarylist
         '
         WriteOnly Property FailureMessage() As String
             Set(ByVal v As String)
-                AddMessage(EW_SESSION_FAILURE_MESSAGE, v)
+                AddSessionMessage(EW_SESSION_FAILURE_MESSAGE, v)
             End Set
         End Property
 
         WriteOnly Property SuccessMessage() As String
             Set(ByVal v As String)
-                AddMessage(EW_SESSION_SUCCESS_MESSAGE, v)
+                AddSessionMessage(EW_SESSION_SUCCESS_MESSAGE, v)
             End Set
         End Property
 
-        Private Sub AddMessage(ByVal name As String, ByVal v As String)
-            Dim sMsg As String = Convert.ToString(ew_Session(name))
-            ew_AddMessage(sMsg, v)
-            ew_Session(name) = sMsg
-        End Sub
-
         Sub ShowMessage()
-            ShowMessage(EW_SESSION_MESSAGE, "ewMessage")
-            ShowMessage(EW_SESSION_SUCCESS_MESSAGE, "ewSuccessMessage")
-            ShowMessage(EW_SESSION_FAILURE_MESSAGE, "ewErrorMessage")
-        End Sub
-
-        Private Sub ShowMessage(ByVal name As String, ByVal css As String)
-            If ew_NotEmpty(ew_Session(name)) Then ew_Write("<p class=""" & css & """>" & ew_Session(name) & "</p>")
-            ew_Session(name) = ""
+            ShowSessionMessages()
         End Sub
 
         ' This page has no header or footer text

@@ -65,9 +65,7 @@ Partial Public Class CompanyFAQdelete
                 Return ew_Session(EW_SESSION_FAILURE_MESSAGE)
             End Get
             Set(ByVal v As String)
-                Dim sMsg As String = Convert.ToString(ew_Session(EW_SESSION_FAILURE_MESSAGE))
-                ew_AddMessage(sMsg, v)
-                ew_Session(EW_SESSION_FAILURE_MESSAGE) = sMsg
+                AddSessionMessage(EW_SESSION_FAILURE_MESSAGE, v)
             End Set
         End Property
 
@@ -77,24 +75,13 @@ Partial Public Class CompanyFAQdelete
                 Return ew_Session(EW_SESSION_SUCCESS_MESSAGE)
             End Get
             Set(ByVal v As String)
-                Dim sMsg As String = Convert.ToString(ew_Session(EW_SESSION_SUCCESS_MESSAGE))
-                ew_AddMessage(sMsg, v)
-                ew_Session(EW_SESSION_SUCCESS_MESSAGE) = sMsg
+                AddSessionMessage(EW_SESSION_SUCCESS_MESSAGE, v)
             End Set
         End Property
 
         ' Show the messages kept in the session, then clear them
         Sub ShowMessage()
-            ShowSessionMessage(EW_SESSION_MESSAGE, "ewMessage")
-            ShowSessionMessage(EW_SESSION_SUCCESS_MESSAGE, "ewSuccessMessage")
-            ShowSessionMessage(EW_SESSION_FAILURE_MESSAGE, "ewErrorMessage")
-        End Sub
-
-        Private Sub ShowSessionMessage(ByVal name As String, ByVal cssClass As String)
-            Dim sMsg As String = Convert.ToString(ew_Session(name))
-            If ew_Empty(sMsg) Then Exit Sub
-            ew_Write("<p class=""" & cssClass & """>" & sMsg & "</p>")
-            ew_Session(name) = ""
+            ShowSessionMessages()
         End Sub
 
         ' Show Page Header

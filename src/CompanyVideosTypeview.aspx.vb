@@ -36,23 +36,13 @@ Partial Public Class CompanyVideosTypeview
                 Return ew_Session(EW_SESSION_FAILURE_MESSAGE)
             End Get
             Set(ByVal v As String)
-                Dim sMsg As String = ew_Session(EW_SESSION_FAILURE_MESSAGE)
-                ew_AddMessage(sMsg, v)
-                ew_Session(EW_SESSION_FAILURE_MESSAGE) = sMsg
+                AddSessionMessage(EW_SESSION_FAILURE_MESSAGE, v)
             End Set
         End Property
 
         ' Show the session's messages once, then clear them
         Sub ShowMessage()
-            ShowMessage(EW_SESSION_MESSAGE, "ewMessage")
-            ShowMessage(EW_SESSION_SUCCESS_MESSAGE, "ewSuccessMessage")
-            ShowMessage(EW_SESSION_FAILURE_MESSAGE, "ewErrorMessage")
-        End Sub
-
-        Private Sub ShowMessage(ByVal name As String, ByVal cssclass As String)
-            If ew_Empty(ew_Session(name)) Then Exit Sub
-            ew_Write("<p class=""" & cssclass & """>" & ew_Session(name) & "</p>")
-            ew_Session(name) = ""
+            ShowSessionMessages()
         End Sub
 
         Sub ShowPageHeader()

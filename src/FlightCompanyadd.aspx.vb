@@ -34,9 +34,7 @@ Partial Public Class FlightCompanyadd
                 Return ew_Session(EW_SESSION_MESSAGE)
             End Get
             Set(ByVal v As String)
-                Dim msg As String = Convert.ToString(ew_Session(EW_SESSION_MESSAGE))
-                ew_AddMessage(msg, v)
-                ew_Session(EW_SESSION_MESSAGE) = msg
+                AddSessionMessage(EW_SESSION_MESSAGE, v)
             End Set
         End Property
 
@@ -46,9 +44,7 @@ Partial Public Class FlightCompanyadd
                 Return ew_Session(EW_SESSION_FAILURE_MESSAGE)
             End Get
             Set(ByVal v As String)
-                Dim msg As String = Convert.ToString(ew_Session(EW_SESSION_FAILURE_MESSAGE))
-                ew_AddMessage(msg, v)
-                ew_Session(EW_SESSION_FAILURE_MESSAGE) = msg
+                AddSessionMessage(EW_SESSION_FAILURE_MESSAGE, v)
             End Set
         End Property
 
@@ -58,26 +54,13 @@ Partial Public Class FlightCompanyadd
                 Return ew_Session(EW_SESSION_SUCCESS_MESSAGE)
             End Get
             Set(ByVal v As String)
-                Dim msg As String = Convert.ToString(ew_Session(EW_SESSION_SUCCESS_MESSAGE))
-                ew_AddMessage(msg, v)
-                ew_Session(EW_SESSION_SUCCESS_MESSAGE) = msg
+                AddSessionMessage(EW_SESSION_SUCCESS_MESSAGE, v)
             End Set
         End Property
 
         ' Show Message (each kind once, then cleared)
         Sub ShowMessage()
-            If ew_NotEmpty(Message) Then
-                ew_Write("<p class=""ewMessage"">" & Message & "</p>")
-                ew_Session(EW_SESSION_MESSAGE) = ""
-            End If
-            If ew_NotEmpty(SuccessMessage) Then
-                ew_Write("<p class=""ewSuccessMessage"">" & SuccessMessage & "</p>")
-                ew_Session(EW_SESSION_SUCCESS_MESSAGE) = ""
-            End If
-            If ew_NotEmpty(FailureMessage) Then
-                ew_Write("<p class=""ewErrorMessage"">" & FailureMessage & "</p>")
-                ew_Session(EW_SESSION_FAILURE_MESSAGE) = ""
-            End If
+            ShowSessionMessages()
         End Sub
 
         ' Show Page Header

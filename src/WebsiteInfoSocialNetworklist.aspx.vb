@@ -52,14 +52,7 @@ Partial Public Class WebsiteInfoSocialNetworklist
 
         ' Writes the messages kept in the session (plain, success, failure) once, then clears them
         Sub ShowMessage()
-            Dim keys As String() = {EW_SESSION_MESSAGE, EW_SESSION_SUCCESS_MESSAGE, EW_SESSION_FAILURE_MESSAGE}
-            Dim classes As String() = {"ewMessage", "ewSuccessMessage", "ewErrorMessage"}
-            For i As Integer = 0 To 2
-                If ew_NotEmpty(ew_Session(keys(i))) Then
-                    ew_Write("<p class=""" & classes(i) & """>" & ew_Session(keys(i)) & "</p>")
-                    ew_Session(keys(i)) = ""
-                End If
-            Next
+            ShowSessionMessages()
         End Sub
 
         ' Ends in "?" so that callers append "name=value"

@@ -219,6 +219,25 @@ Partial Public Class AspNetMaker9_Travel_System_Centralized
                 AspNetMaker9_Travel_System_Centralized.ObjForm = v
             End Set
         End Property
+
+        ' Messages are kept in the session until ShowSessionMessages writes each kind once
+        Protected Sub AddSessionMessage(ByVal name As String, ByVal msg As String)
+            Dim sMsg As String = Convert.ToString(ew_Session(name))
+            ew_AddMessage(sMsg, msg)
+            ew_Session(name) = sMsg
+        End Sub
+
+        Protected Sub ShowSessionMessages()
+            ShowSessionMessage(EW_SESSION_MESSAGE, "ewMessage")
+            ShowSessionMessage(EW_SESSION_SUCCESS_MESSAGE, "ewSuccessMessage")
+            ShowSessionMessage(EW_SESSION_FAILURE_MESSAGE, "ewErrorMessage")
+        End Sub
+
+        Private Sub ShowSessionMessage(ByVal name As String, ByVal cssClass As String)
+            If ew_Empty(ew_Session(name)) Then Exit Sub
+            ew_Write("<p class=""" & cssClass & """>" & ew_Session(name) & "</p>")
+            ew_Session(name) = ""
+        End Sub
     End Class
 
     ' ----------------------------------------------------------------------
